@@ -1415,6 +1415,7 @@ Partial Public Class Form1
         stann5 = 660
         BlankN = 0
         ReceiveSig = 1
+        gokakuten = 90 '合格点
         ' Receiving starts in English mode, so EnglishTable is the one in use until the mode
         ' changes.
         EnglishMode = True

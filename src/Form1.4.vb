@@ -509,6 +509,44 @@ Partial Public Class Form1
         Ncount = 0
 
     End Sub
+    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+        Timer1.Enabled = False '信号間隔計測終了
+        startflag = False
+        ' 次の発信は測定した速度から始める
+        SetNumericUpDownValue()
+    End Sub
+    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
+        Me.Close()
+    End Sub
+    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
+        ' 空白を除いて同じ位置の文字を比べる
+        Dim q As String = String.Concat(RichTextBox1.Text.Where(Function(c) Not Char.IsWhiteSpace(c)))
+        Dim a As String = String.Concat(RichTextBox2.Text.Where(Function(c) Not Char.IsWhiteSpace(c)))
+        Dim score As Integer = 0
+        For i As Integer = 0 To Math.Min(q.Length, a.Length) - 1
+            If q(i) = a(i) Then
+                score = score + 1
+            End If
+        Next
+        If score > 0 Then
+            score = score * 100 \ Math.Max(q.Length, a.Length)
+        End If
+        Dim kekka As String = "得点　" & score & "点　速度　" & TextBox1.Text & "字/分"
+        If score >= gokakuten Then
+            Using f As New Form2()
+                f.Label1.Text = TextBox2.Text & f.Label1.Text
+                f.Label3.Text = kekka
+                f.ShowDialog(Me)
+            End Using
+        Else
+            MessageBox.Show(kekka & vbCrLf & "合格点に達しませんでした。", "判定")
+        End If
+    End Sub
+    Private Sub RichTextBox1_TextChanged(sender As Object, e As EventArgs) Handles RichTextBox1.TextChanged
+        If Not hanteiFlag Then
+            mondai = RichTextBox1.Text
+        End If
+    End Sub
     Public Sub SigTreat(ByVal data_n As Integer)
         Dim sigmax, sigmin, sigmax_tmp, sigmin_tmp As Integer
         Dim heikin, sigAveNew, spacemin, spacemax, spaceAveNew As Integer

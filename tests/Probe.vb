@@ -34,3 +34,34 @@ Friend Module Probe
         Return f
     End Function
 End Module
+
+''' <summary>
+''' Closes from a timer each MessageBox or Form2 that the program opens while a test runs, and keeps
+''' what each said: a MessageBox's text, or Form2's Label1 and Label3 (closed by its OK button).
+''' </summary>
+Friend Class Dialogs
+    Implements IDisposable
+
+    Public ReadOnly Said As New List(Of String)
+    Private WithEvents Ticker As New Timer With {.Interval = 50}
+
+    Public Sub New()
+        Ticker.Start()
+    End Sub
+
+    Private Sub Ticker_Tick(sender As Object, e As EventArgs) Handles Ticker.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+            If TypeOf f Is Form2 Then
+                Said.Add(Ctl(f, "Label1").Text & "|" & Ctl(f, "Label3").Text)
+                CType(Ctl(f, "Button1"), Button).PerformClick()
+            ElseIf f.GetType().Name = "MessageBoxForm" Then
+                Said.Add(CStr(GetMember(f, "msgbox_text")))
+                f.Close()
+            End If
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ticker.Dispose()
+    End Sub
+End Class
