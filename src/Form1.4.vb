@@ -566,6 +566,7 @@ Partial Public Class Form1
                 ReceiveSig = 1
                 BlankFlag = False
                 BlankN = 0
+                OneSpaceOutFlag = False
             Else
                 ' A gap longer than SpaceAve ends a character, but only if at least one signal is
                 ' pending.
@@ -585,7 +586,8 @@ Partial Public Class Form1
                     ReceiveSig = 1
                     SigCount = 0
                     SpaceCount = 0
-                    SigStart = False
+                    ' この間隔の終わりは次の文字の最初の信号の始まり
+                    SigStart = True
                     OneWordOutFlag = True
                     OneSpaceOutFlag = False
                     Space30 = False
