@@ -1,15 +1,4 @@
 Public Class ButtonTests
-    ''' <summary>Shows Form1 with a port chosen (opened or not) and a name entered.</summary>
-    Private Function Ready(d As Dialogs) As Form1
-        Dim f As Form1 = ShowForm1()
-        Dim ports As ComboBox = CType(Ctl(f, "ComboBox1"), ComboBox)
-        ports.Items.Add("/dev/no-such-port")
-        ports.SelectedIndex = ports.Items.Count - 1
-        Ctl(f, "TextBox2").Text = "JA1ABC"
-        d.Said.Clear()
-        Return f
-    End Function
-
     <Fact>
     Public Sub StartNormalisesThePracticeTextAndClearsTheDecodedBox()
         Using d As New Dialogs, f As Form1 = Ready(d)
