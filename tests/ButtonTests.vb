@@ -50,7 +50,7 @@ Public Class ButtonTests
 
     <Fact>
     Public Sub F3Quits()
-        Using f As Form1 = ShowForm1()
+        Using d As New Dialogs, f As Form1 = ShowForm1()
             CallPrivate(f, "Form1_KeyDown", f, New KeyEventArgs(Keys.F3))
             Assert.True(f.IsDisposed)
         End Using

@@ -1,7 +1,7 @@
 Public Class DecodeTests
     <Fact>
     Public Sub OneLetterWordAfterAPauseIsDecoded()
-        Using f As Form1 = ShowForm1()
+        Using d As New Dialogs, f As Form1 = ShowForm1()
             Key(f, "-.-. --.- / -.. . / .--- .- .---- -..- -.-- --.. / -.-")
             Assert.Equal("CQ DE JA1XYZ K ", Decoded(f))
         End Using
@@ -9,7 +9,7 @@ Public Class DecodeTests
 
     <Fact>
     Public Sub RunTogetherLettersAreSplit()
-        Using f As Form1 = ShowForm1()
+        Using d As New Dialogs, f As Form1 = ShowForm1()
             Key(f, "-.-.--.-")
             Assert.Equal("CQ ", Decoded(f))
         End Using
@@ -17,7 +17,7 @@ Public Class DecodeTests
 
     <Fact>
     Public Sub CorrectionSignRemovesTheLastCharacterInJapanese()
-        Using f As Form1 = ShowForm1()
+        Using d As New Dialogs, f As Form1 = ShowForm1()
             CType(Ctl(f, "RadioButton2"), RadioButton).PerformClick()
             Key(f, "-.-. -.-. ...-. -.-")
             Assert.Equal("にわ　", Decoded(f))
@@ -26,7 +26,7 @@ Public Class DecodeTests
 
     <Fact>
     Public Sub ModeDecidesTheTable()
-        Using f As Form1 = ShowForm1()
+        Using d As New Dialogs, f As Form1 = ShowForm1()
             For Each mode As String In {"RadioButton2", "RadioButton3", "RadioButton1"}
                 CType(Ctl(f, mode), RadioButton).PerformClick()
                 Key(f, ".- -...")
@@ -37,7 +37,7 @@ Public Class DecodeTests
 
     <Fact>
     Public Sub ParenthesesSwitchBetweenEnglishAndJapanese()
-        Using f As Form1 = ShowForm1()
+        Using d As New Dialogs, f As Form1 = ShowForm1()
             Key(f, "-.- .-..-. / -.-. -.--.- / -.-")
             Assert.Equal("K) 　ニ（ K ", Decoded(f))
         End Using
@@ -45,7 +45,7 @@ Public Class DecodeTests
 
     <Fact>
     Public Sub SpeedIsMeasuredFromTheKeying()
-        Using f As Form1 = ShowForm1()
+        Using d As New Dialogs, f As Form1 = ShowForm1()
             Key(f, "-.-. --.- / -.-. --.- / -.. . / .--- .- .---- -..- -.-- --.. / .--- .- .---- -..- -.-- --.. / -.-", 80)
             Assert.EndsWith("JA1XYZ JA1XYZ K ", Decoded(f))
             Assert.InRange(CInt(Ctl(f, "TextBox1").Text), 75, 85)

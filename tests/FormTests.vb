@@ -1,7 +1,7 @@
 Public Class FormTests
     <Fact>
     Public Sub PasteMenuInsertsPlainTextAtTheCaret()
-        Using f As Form1 = ShowForm1()
+        Using d As New Dialogs, f As Form1 = ShowForm1()
             Dim box As RichTextBox = CType(Ctl(f, "RichTextBox1"), RichTextBox)
             Dim data As New DataObject()
             data.SetData(DataFormats.Rtf, "{\rtf1 {\b bold}}")

@@ -3,7 +3,7 @@ Imports System.IO.Ports
 Public Class StartTests
     <Fact>
     Public Sub ProgramStartsWithTablesAndDefaults()
-        Using f As Form1 = ShowForm1()
+        Using d As New Dialogs, f As Form1 = ShowForm1()
             Assert.Equal("A", CType(GetMember(f, "EnglishTable"), String())(5))
             Assert.Equal("い", CType(GetMember(f, "JapaneseTable"), String())(5))
             Assert.Equal(50D, CType(Ctl(f, "NumericUpDown1"), NumericUpDown).Value)
