@@ -691,8 +691,6 @@ Partial Public Class Form1
                                     SignalAverage = sigAveNew
                                     SpaceAve = spaceAveNew
                                     stann5 = spacemin * 5.5
-                                    ' This runs on the serial port's thread, so the UI update is
-                                    ' posted to the form.
                                     BeginInvoke(Sub()
                                                     TextBox1.Text = InfValue
                                                 End Sub)
@@ -708,6 +706,8 @@ Partial Public Class Form1
         Dim i, r As Integer
         Dim ss As String
         Dim buf As Char = ControlChars.Cr
+        ' 前の読み込みで CR まで届かなかった値の頭
+        Static rest As String = ""
         ' Bytes are read even before start, so values keyed earlier are not handled once practice
         ' begins.
         Dim dt(SerialPort1.BytesToRead - 1) As Byte
@@ -718,19 +718,22 @@ Partial Public Class Form1
         If startflag = False Then
             Exit Sub
         End If
-        ss = System.Text.Encoding.GetEncoding("SHIFT-JIS").GetString(dt)
+        ss = rest & System.Text.Encoding.GetEncoding("SHIFT-JIS").GetString(dt)
         Do
-            ' Only the text before the first CR is parsed; clearing ss ends the loop after one
-            ' value per read.
+            ' Each CR-terminated value is parsed in turn; a value whose CR has not arrived yet is
+            ' kept for the next read.
             i = ss.IndexOf(buf)
             If i > 0 Then
                 r = Val(ss.Substring(0, i))
                 If r > 0 Then
-                    SigTreat(r)
-                    ss = ""
+                    ' SigTreat is posted to the UI thread, where Timer1_Tick runs, so the two never
+                    ' change the decoding state at the same time.
+                    BeginInvoke(New Action(Of Integer)(AddressOf SigTreat), r)
+                    ss = ss.Substring(i + 1)
                 End If
             End If
         Loop While r > 0 And i > 0
+        rest = If(i < 0, ss, "")
 
     End Sub
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick

@@ -29,21 +29,40 @@ Public Class LineTests
             ports.Items.Add(keyer.Name)
             ports.SelectedItem = keyer.Name
             Ctl(f, "TextBox2").Text = "JA1ABC"
-            Dim line As Action(Of Integer) =
-                Sub(n)
-                    keyer.Send(n & vbCr)
+            Dim send As Action(Of String) =
+                Sub(text)
+                    keyer.Send(text)
                     For i As Integer = 1 To 200
                         If port.BytesToRead > 0 Then Exit For
                         Thread.Sleep(10)
                     Next
+                End Sub
+            Dim line As Action(Of Integer) =
+                Sub(n)
+                    send(n & vbCr)
                     f.SerialPort1_DataReceived(port, Nothing)
+                    Application.DoEvents()
                 End Sub
             CType(Ctl(f, "Button1"), Button).PerformClick()
             Key(f, "-.-", report:=line)
             Assert.Equal(" K ", Decoded(f))
+
+            ' 一度に届いた二つの値も、二回に分かれて届いた値も読む。受信スレッドで読んだ値は
+            ' フォームのスレッドが Timer1_Tick の合間に処理する
+            send("5420" & vbCr & "60" & vbCr & "50")
+            Dim reader As New Thread(Sub() f.SerialPort1_DataReceived(port, Nothing))
+            reader.Start()
+            reader.Join()
+            Assert.False(CBool(GetMember(f, "SigStart")))
+            send("60" & vbCr & "180" & vbCr)
+            f.SerialPort1_DataReceived(port, Nothing)
+            Application.DoEvents()
+            Pass(f, 1000)
+            Assert.Equal(" K A ", Decoded(f))
+
             CType(Ctl(f, "Button2"), Button).PerformClick()
             Key(f, ".-", report:=line)
-            Assert.Equal(" K ", Decoded(f))
+            Assert.Equal(" K A ", Decoded(f))
         End Using
     End Sub
 End Class
