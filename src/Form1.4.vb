@@ -141,7 +141,8 @@ Partial Public Class Form1
         Loop
     End Sub
     ''' <summary>
-    ''' Removes the last decoded character, stepping over one trailing space so the space stays.
+    ''' Removes the last decoded character, stepping over one trailing space (" " or "　") so the
+    ''' space stays.
     ''' Invoke blocks until the UI thread has done it.
     ''' </summary>
     Private Sub ProcessTeisei()
@@ -149,9 +150,10 @@ Partial Public Class Form1
             RichTextBox2.Invoke(Sub()
                                     ProcessTeisei()
                                 End Sub)
+            Return
         ElseIf RichTextBox2.TextLength > 0 Then
             Dim pos As Integer = RichTextBox2.TextLength - 1
-            If RichTextBox2.Text(pos) = " " Then
+            If RichTextBox2.Text(pos) = " " OrElse RichTextBox2.Text(pos) = "　" Then
                 pos = pos - 1
             End If
             If pos >= 0 Then

@@ -21,6 +21,9 @@ Public Class DecodeTests
             CType(Ctl(f, "RadioButton2"), RadioButton).PerformClick()
             Key(f, "-.-. -.-. ...-. -.-")
             Assert.Equal("にわ　", Decoded(f))
+            ' 語間の後でも、消すのは全角の空白ではなくその前の文字
+            Key(f, "...-. -.-")
+            Assert.Equal("に　わ　", Decoded(f))
         End Using
     End Sub
 
