@@ -24,7 +24,7 @@ Partial Public Class Form1
 
     Private Sub OpenSerialPort()
         If SerialPort1.IsOpen Then
-            MessageBox.Show("このCOMポートは他のアプリケーションで使用中です。他のCOMポートを選択してください。", "注意")
+            MessageBox.Show("このCOMポートは既に開いています。", "注意")
         Else
             Try
                 ' Open failures are shown in a message box instead of propagating, so the port

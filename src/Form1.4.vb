@@ -299,7 +299,7 @@ Partial Public Class Form1
     Private Function ConvertHiraganaToUpperCase(ByVal input As String) As String
         Dim sb As New StringBuilder()
         For Each c As Char In input
-            If "ぁ" <= c AndAlso c <= "ん" Then ' ひらがなの範囲内であれば
+            If "ぁ" <= c AndAlso c <= "ゖ" Then ' ひらがなの範囲内であれば
                 Dim hiraganaUpper As Char = ConvertToHiraganaUpper(c)
                 If hiraganaUpper <> vbNullChar Then
                     c = hiraganaUpper

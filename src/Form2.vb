@@ -41,6 +41,7 @@ Public Class Form2
             px = qx
             py = qy
         Next
+        pn.Dispose()
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
