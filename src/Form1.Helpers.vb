@@ -1,5 +1,3 @@
-Imports Microsoft.VisualBasic.FileIO
-
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 

@@ -19,14 +19,12 @@ Partial Public Class Form1
         End If
     End Sub
     Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox1.SelectedIndexChanged
-        Dim item As Integer
         If hComSet Then
             ' PortName cannot be changed while the port is open.
             SerialPort1.Close()
             hComSet = Not hComSet
         End If
-        item = ComboBox1.SelectedIndex
-        SerialPort1.PortName = ComboBox1.Items.Item(item)
+        SerialPort1.PortName = ComboBox1.Items.Item(ComboBox1.SelectedIndex)
         hComSet = True
         OpenSerialPort()
     End Sub
@@ -124,7 +122,6 @@ Partial Public Class Form1
                 ext1 = ExtendedOneWord(k)
             Loop While ext1 <> 0
             ss = startbit + 1
-            k = k
             For i = 0 To (SpaceC - startbit - 1)
                 k = k * 2
             Next i
@@ -482,15 +479,12 @@ Partial Public Class Form1
         RichTextBox1.Text = input
         Dim cleanedInput As String = RemoveInvisibleCharacters(input)
         If EnglishMode Then
-            Dim result As String = ConvertToUpperCaseMixed(cleanedInput)
-            RichTextBox1.Text = result
+            RichTextBox1.Text = ConvertToUpperCaseMixed(cleanedInput)
         Else
             If Hira_Kana = 0 Then
-                Dim result As String = ConvertHiraganaToUpperCase(cleanedInput)
-                RichTextBox1.Text = result
+                RichTextBox1.Text = ConvertHiraganaToUpperCase(cleanedInput)
             Else
-                Dim result As String = ConvertKatakanaToUpperCase(cleanedInput)
-                RichTextBox1.Text = result
+                RichTextBox1.Text = ConvertKatakanaToUpperCase(cleanedInput)
             End If
             ' This must run after the filter, since the filter would drop the separate ゛ and ゜
             ' this adds. Splitting them lets each mark line up with its own decoded sign.
@@ -707,7 +701,6 @@ Partial Public Class Form1
     Public Sub SerialPort1_DataReceived(ByVal sender As System.Object, ByVal e As System.IO.Ports.SerialDataReceivedEventArgs) Handles SerialPort1.DataReceived
         Dim i, r As Integer
         Dim ss As String
-        Dim buf As Char = ControlChars.Cr
         ' 前の読み込みで CR まで届かなかった値の頭
         Static rest As String = ""
         ' Bytes are read even before start, so values keyed earlier are not handled once practice
@@ -724,7 +717,7 @@ Partial Public Class Form1
         Do
             ' Each CR-terminated value is parsed in turn; a value whose CR has not arrived yet is
             ' kept for the next read.
-            i = ss.IndexOf(buf)
+            i = ss.IndexOf(ControlChars.Cr)
             If i > 0 Then
                 r = Val(ss.Substring(0, i))
                 If r > 0 Then
