@@ -3,15 +3,7 @@ Imports System.IO.Ports
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Dim at class level makes these Private to Form1. Until assigned they hold False, 0 or
-    ''' Nothing.
-    ''' </summary>
     Dim hComSet As Boolean
-    ''' <summary>
-    ''' These arrays are declared without bounds and stay Nothing until allocated by ReDim or
-    ''' assignment. Indexing one before that throws NullReferenceException.
-    ''' </summary>
     Dim EnglishTable() As String
     Dim JapaneseTable() As String
     Dim KatakanaTable() As String
@@ -24,9 +16,6 @@ Partial Public Class Form1
     Dim SigAveCount As Integer
     Dim BlankN As Integer
     Dim BlankFlag As Boolean
-    ''' <summary>
-    ''' Same rule as the tables above: these arrays have no storage until ReDim or assignment.
-    ''' </summary>
     Dim SigAveLen() As Integer
     Dim SpaceAveLen() As Integer
     Dim OneSpaceOutFlag As Boolean

@@ -9,9 +9,6 @@ Partial Public Class Form1
         End If
     End Sub
 
-    ''' <summary>
-    ''' Matches only Subs that take a single String argument.
-    ''' </summary>
     Private Delegate Sub AppendTextDelegate(text As String)
 
     Private Sub AppendTextToRichTextBox(ByVal text As String)

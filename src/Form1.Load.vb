@@ -1401,12 +1401,8 @@ Partial Public Class Form1
         KatakanaTable(2023) = "０２"
         KatakanaTable(2031) = "０１"
 
-        ' Setting Checked in code raises CheckedChanged, as a click would. It also clears any
-        ' other radio button in the same container.
         Me.RadioButton1.Checked = True
 
-        ' The value must lie within the control's Minimum and Maximum, or WinForms throws
-        ' ArgumentOutOfRangeException during load.
         Me.NumericUpDown1.Value = 50
 
         SignalAverage = 240
@@ -1421,8 +1417,6 @@ Partial Public Class Form1
         EnglishMode = True
 
         Hira_Kana = 1
-        ' The Integer 1 is turned into the string "1" by implicit conversion. This only compiles
-        ' with Option Strict Off.
         TextBox1.Text = 1
         ' With KeyPreview on, the form sees key events before the focused control, so form-level
         ' key handling works even while the text box has focus.
