@@ -259,7 +259,7 @@ Partial Public Class Form1
     End Sub
     Private Sub NumericUpDown1_ValueChanged(sender As Object, e As EventArgs) Handles NumericUpDown1.ValueChanged
         Dim i As Integer
-        i = Convert.ToInt32(NumericUpDown1.Value)
+        i = NumericUpDown1.Value
         ' At 100 the signal and space thresholds become 60000/500 = 120 and stann5 becomes
         ' 5.5*120/2 = 330. Button1 restores these Previous values at each start.
         SignalAverage = 60000 / (i * 5)

@@ -19,24 +19,24 @@ Public Class Form2
         ' Divisor is 80, not 180, so k=60 gives 0.75π, a 135° tilt.
         alph = k / 80 * Math.PI
         ' At θ=0 this reduces to (r·cosα+m, r·sinα+n), about (64, 115) for r=50.
-        px = CInt(Fix(r * Math.Cos(0) * Math.Cos(alph) - yr * Math.Sin(0) * Math.Sin(alph) + m))
-        py = CInt(Fix(r * Math.Cos(0) * Math.Sin(alph) + yr * Math.Sin(0) * Math.Cos(alph) + n))
+        px = Fix(r * Math.Cos(0) * Math.Cos(alph) - yr * Math.Sin(0) * Math.Sin(alph) + m)
+        py = Fix(r * Math.Cos(0) * Math.Sin(alph) + yr * Math.Sin(0) * Math.Cos(alph) + n)
         For j = 0 To 359
             thta = j / 180 * Math.PI
-            qx = CInt(Fix(r * Math.Cos(thta) * Math.Cos(alph) - yr * Math.Sin(thta) * Math.Sin(alph) + m))
-            qy = CInt(Fix(r * Math.Cos(thta) * Math.Sin(alph) + yr * Math.Sin(thta) * Math.Cos(alph) + n))
+            qx = Fix(r * Math.Cos(thta) * Math.Cos(alph) - yr * Math.Sin(thta) * Math.Sin(alph) + m)
+            qy = Fix(r * Math.Cos(thta) * Math.Sin(alph) + yr * Math.Sin(thta) * Math.Cos(alph) + n)
             g.DrawLine(pn, px, py, qx, qy)
             px = qx
             py = qy
         Next
         ' Same centre and tilt; extent is about ±63 px, so it fits the 214×146 box.
         r = 70 : yr = 55
-        px = CInt(Fix(r * Math.Cos(0) * Math.Cos(alph) - yr * Math.Sin(0) * Math.Sin(alph) + m))
-        py = CInt(Fix(r * Math.Cos(0) * Math.Sin(alph) + yr * Math.Sin(0) * Math.Cos(alph) + n))
+        px = Fix(r * Math.Cos(0) * Math.Cos(alph) - yr * Math.Sin(0) * Math.Sin(alph) + m)
+        py = Fix(r * Math.Cos(0) * Math.Sin(alph) + yr * Math.Sin(0) * Math.Cos(alph) + n)
         For j = 0 To 359
             thta = j / 180 * Math.PI
-            qx = CInt(Fix(r * Math.Cos(thta) * Math.Cos(alph) - yr * Math.Sin(thta) * Math.Sin(alph) + m))
-            qy = CInt(Fix(r * Math.Cos(thta) * Math.Sin(alph) + yr * Math.Sin(thta) * Math.Cos(alph) + n))
+            qx = Fix(r * Math.Cos(thta) * Math.Cos(alph) - yr * Math.Sin(thta) * Math.Sin(alph) + m)
+            qy = Fix(r * Math.Cos(thta) * Math.Sin(alph) + yr * Math.Sin(thta) * Math.Cos(alph) + n)
             g.DrawLine(pn, px, py, qx, qy)
             px = qx
             py = qy
