@@ -471,7 +471,6 @@ Partial Public Class Form1
         hanteiFlag = True
         RichTextBox1.Text = mondai
 
-        hanteiFlag = False
         Dim input As String = RichTextBox1.Text
 
         ' 先頭と末尾の空白を削除
@@ -490,6 +489,7 @@ Partial Public Class Form1
             ' this adds. Splitting them lets each mark line up with its own decoded sign.
             ConvertDakutenAndHandakuten()
         End If
+        hanteiFlag = False
         ' Each attempt starts from the speed set in NumericUpDown1, not from the last adaptation.
         SigCount = 0
         SigAveCount = 0

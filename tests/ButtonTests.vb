@@ -14,6 +14,9 @@ Public Class ButtonTests
             Ctl(f, "RichTextBox1").Text = "ガッコウ　ァ"
             CType(Ctl(f, "Button1"), Button).PerformClick()
             Assert.Equal("カ゛ツコウ　ア", Ctl(f, "RichTextBox1").Text)
+            ' 同じ練習文でもう一度始めても濁点は残る
+            CType(Ctl(f, "Button1"), Button).PerformClick()
+            Assert.Equal("カ゛ツコウ　ア", Ctl(f, "RichTextBox1").Text)
             Assert.Empty(d.Said)
         End Using
     End Sub
